@@ -144,7 +144,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub A_call_without_a_digit_third_in_lowercase_after_another_run()
+    Public Sub A_lowercase_call_with_a_letter_third_on_a_second_run()
         Generate("K1ABC", "FN42", "37 dBm")
         Generate("g4abc", "io91", "20 dBm")
         Assert.Equal("3,3,2,2,0,0,2,2,1,0,0,0,3,3,3,0,2,0,1,2,2,3,0,3,1,1,1,2,0,2,2,2,0,0,1,2,0,3,2,1,0,0,2,2,2,0,1,2,1,3,2,2,3,1,2,1,0,0,0,1,3,2,1,0,2,0,0,1,3,0,1,2,3,0,1,2,3,2,0,3,2,2,1,0,3,1,0,0,2,3,3,0,3,0,1,0,2,0,1,2,0,2,2,2,3,0,0,1,2,2,1,3,1,0,1,1,2,2,1,3,2,3,0,2,2,1,3,1,2,2,2,0,0,1,0,3,2,2,3,1,0,2,0,0,2,2,2,3,1,0,3,0,1,3,0,2,2,3,1,0,2,0",
