@@ -395,12 +395,12 @@ Public Class Form1
     Private Sub TextBox_locator_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox_locator.KeyPress
 
         Dim Data As Integer          ' data to obtain bit values of entered value
-        ' The first two characters must be letters and the rest digits. The choice depends on the
-        ' current length, not on the caret position.
+        ' The first two characters must be letters from A to R and the rest digits. The choice
+        ' depends on the current length, not on the caret position.
         If TextBox_locator.TextLength < 2 Then
             Data = Asc(e.KeyChar)
-            If (Data >= Asc("A") AndAlso Data <= Asc("Z")) _
-                OrElse (Data >= Asc("a") AndAlso Data <= Asc("z")) _
+            If (Data >= Asc("A") AndAlso Data <= Asc("R")) _
+                OrElse (Data >= Asc("a") AndAlso Data <= Asc("r")) _
                 OrElse (Data = Asc(vbBack)) Then      '  data will be accepted in textbox
             Else
                 e.Handled = True       ' won't accept the text event
@@ -423,6 +423,8 @@ Public Class Form1
                 locatorenter = TextBox_locator.Text
                 ErrorProvider2.Clear()
                 ErrorProvider4.Clear()
+            Else
+                locatorentered = False
             End If
         Else
             locatorentered = False

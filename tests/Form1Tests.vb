@@ -97,6 +97,11 @@ Public Class Form1Tests
         Assert.Equal("", Box("TextBox_symbHex").Text)
         Assert.False(Box("Button_symb_clipboard").Enabled)
         Assert.False(Box("Button_symb_hex_clipboard").Enabled)
+
+        Generate("K1ABC", "FN42", "37 dBm")
+        Box("TextBox_locator").Text = "FN4"
+        Click("Button_generate")
+        Assert.Equal("", Box("TextBox_symb").Text)
     End Sub
 
     <Fact>
@@ -121,6 +126,9 @@ Public Class Form1Tests
             Assert.False(Accepts("TextBox_callsign", key), key)
         Next
         Assert.True(Accepts("TextBox_locator", "f"c))
+        For Each key In "Ss"
+            Assert.False(Accepts("TextBox_locator", key), key)
+        Next
         Assert.False(Accepts("TextBox_locator", "4"c))
         Box("TextBox_locator").Text = "FN"
         Assert.True(Accepts("TextBox_locator", "4"c))
