@@ -77,20 +77,20 @@ Public Class Form1
 
         ' Characters past the text length keep the space padding.
         For i1 = 1 To Len(callsignenter)           ' Convert user's callsign to ASCII decimal
-            callsign(i1 - 1) = Asc((Mid(callsignenter, i1, 1)))
+            callsign(i1 - 1) = Asc(Mid(callsignenter, i1, 1))
         Next i1
 
         For i2 = 1 To Len(locatorenter)            ' Convert user's locator to ASCII decimal
-            locator(i2 - 1) = Asc((Mid(locatorenter, i2, 1)))
+            locator(i2 - 1) = Asc(Mid(locatorenter, i2, 1))
         Next i2
 
         For i3 = 1 To Len(powerenter)              ' Convert user's power to ASCII decimal
-            power(i3 - 1) = Asc((Mid(powerenter, i3, 1)))
+            power(i3 - 1) = Asc(Mid(powerenter, i3, 1))
         Next i3
 
         For i4 = 0 To 5                            ' Convert callsign using rules of K1JT
             ' A space (32) becomes 36, digits become 0-9 and letters 10-35.
-            If callsign(i4) = Asc(CStr(" ")) Then
+            If callsign(i4) = Asc(" ") Then
                 callsign(i4) = callsign(i4) + 4
             End If
             If callsign(i4) > 47 And callsign(i4) < 58 Then
