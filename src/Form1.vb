@@ -130,20 +130,20 @@ Public Class Form1
         For i5 = 0 To 3                            ' Convert gridsquare using rules of K1JT
             ' Uppercase letters count only from A to R.
             If (locator(i5) > 64) And (locator(i5) < 83) Then
-                locator(i5) = locator(i5) - &H41
+                locator(i5) = locator(i5) - 65
             ElseIf (locator(i5) > 96) And (locator(i5) < 123) Then
-                locator(i5) = locator(i5) - &H61
+                locator(i5) = locator(i5) - 97
             ElseIf (locator(i5) > 47) And (locator(i5) < 58) Then
-                locator(i5) = locator(i5) - &H30
+                locator(i5) = locator(i5) - 48
             End If
         Next i5
 
         ' With "AA00", M1 = 180*179 = 32220.
-        M1 = &HB4 * (&HB3 - 10 * locator(0) - locator(2)) + 10 * locator(1) + locator(3)
+        M1 = 180 * (179 - 10 * locator(0) - locator(2)) + 10 * locator(1) + locator(3)
         ' Two ASCII digits give the level, so "37" gives 10*3 + 7 = 37.
-        pwr_lvl = 10 * (power(0) - &H30) + power(1) - &H30   ' Generate the power - affected by power variable's scope
+        pwr_lvl = 10 * (power(0) - 48) + power(1) - 48   ' Generate the power - affected by power variable's scope
         ' M must fit in 22 bits. With "AA00" and 37 it is 4,124,160 + 37 + 64 = 4,124,261.
-        M = CType((&H80 * M1 + pwr_lvl + &H40), UInt64)
+        M = CType((128 * M1 + pwr_lvl + 64), UInt64)
 
         ' N's 28 bits, then M's 22 bits, go in MSB first. N fills c(0)-c(2) and the high nibble of
         ' c(3). M fills the low nibble of c(3) through the top two bits of c(6). CType throws if N
